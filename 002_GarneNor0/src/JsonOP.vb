@@ -112,9 +112,7 @@ Public Class ClipList
     Public Sub Up(id As String, Con As String)
         For ii = 0 To AllData.Count - 1
             If AllData.Item(ii).id = id Then
-                ' Edited content is stored escaped; GetTxt unescapes the whole file before
-                ' parsing.
-                AllData.Item(ii).Content = escape(Con)
+                AllData.Item(ii).Content = Con
                 Exit For
             End If
         Next
@@ -123,8 +121,8 @@ Public Class ClipList
     Public Sub SaveJson()
         Dim s = JsonConvert.SerializeObject(AllData)
         ' Mode 2 opens with FileMode.Create, truncating the file so it holds only the current
-        ' list.
-        writeNewtext(_PATH, 2, s)
+        ' list. The file holds the JSON escaped; GetTxt unescapes it before parsing.
+        writeNewtext(_PATH, 2, escape(s))
     End Sub
     ''' <summary>
     ''' Appends to AllData without clearing it, so a second call duplicates entries. On an empty or

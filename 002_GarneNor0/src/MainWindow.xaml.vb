@@ -39,6 +39,10 @@ Public Class MainWindow
     Dim Notify As System.Windows.Forms.NotifyIcon = New System.Windows.Forms.NotifyIcon
     Private m_HotKeySettings As Dictionary(Of EHotKeySetting, Integer) = New Dictionary(Of EHotKeySetting, Integer)
     Dim m_Hwnd, Me_Hwnd, hWndNextViewer As IntPtr
+    ''' <summary>
+    ''' The last foreground window that is not this one; the paste actions bring it back.
+    ''' </summary>
+    Dim prevHwnd As Long
     Dim hWndSource As HwndSource
     Dim NavId As Integer = 0
     Dim imgAnimation As String = "ImageChanged1"
@@ -444,7 +448,7 @@ Public Class MainWindow
             Case "O"
                 OcrScrollBox.SetOcrText(id, con)
         End Select
-        ClipS.SaveJson()
+        ClipS.Up(id, con)
     End Sub
     Private Sub TopNav_Loaded(sender As Object, e As RoutedEventArgs)
         AddHandler TopNav.BtnClik, AddressOf TopNav_BtnClik
