@@ -33,6 +33,7 @@ Public Class FileAttributes
         <MarshalAs(UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
     End Structure
     Private Const SHGFI_ICON As UInteger = &H100
+    Private Const SHGFI_USEFILEATTRIBUTES As UInteger = &H10
     <DllImport("shell32.dll", CharSet:=CharSet.Unicode)>
     Private Shared Function SHGetFileInfo(pszPath As String, dwFileAttributes As UInteger, ByRef psfi As SHFILEINFO, cbFileInfo As UInteger, uFlags As UInteger) As IntPtr
     End Function
@@ -41,11 +42,13 @@ Public Class FileAttributes
     End Function
 
     ''' <summary>
-    ''' The shell's icon of a file or folder.
+    ''' The shell's icon of a file or folder; for a path that is gone, the icon of its type.
     ''' </summary>
     Public Function getIcon(path As String) As System.Drawing.Icon
         Dim info As New SHFILEINFO
-        SHGetFileInfo(path, 0, info, CUInt(Marshal.SizeOf(info)), SHGFI_ICON)
+        Dim flags As UInteger = SHGFI_ICON
+        If Not File.Exists(path) AndAlso Not Directory.Exists(path) Then flags = flags Or SHGFI_USEFILEATTRIBUTES
+        SHGetFileInfo(path, &H80, info, CUInt(Marshal.SizeOf(info)), flags)
         Dim icon = CType(System.Drawing.Icon.FromHandle(info.hIcon).Clone(), System.Drawing.Icon)
         DestroyIcon(info.hIcon)
         Return icon

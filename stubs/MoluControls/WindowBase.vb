@@ -1,8 +1,6 @@
 ' Stand-in for the MoluControls library's WindowBase: a borderless window whose frame (see
 ' Themes/Generic.xaml) shows the glyph PIcon, raising PowerEve("Power") when clicked, and a close
 ' control raising PowerEve("Close"). SdWidth is the width of the shadow border round the frame.
-Imports System.Windows.Input
-
 Public Class WindowBase
     Inherits Window
     Public Event PowerEve(s As String)
@@ -64,7 +62,5 @@ Public Class WindowBase
                                         Me.Close()
                                     End Sub
         End If
-        Dim bar = TryCast(GetTemplateChild("PART_Bar"), UIElement)
-        If bar IsNot Nothing Then AddHandler bar.MouseLeftButtonDown, Sub(s As Object, e As MouseButtonEventArgs) DragMove()
     End Sub
 End Class
