@@ -737,6 +737,7 @@ Public Class MainWindow
             AddHandler PicScrollBox.ReAction, AddressOf newImg_DelImg
             AddHandler OcrScrollBox.ReAction, AddressOf newImg_DelImg
             AddHandler FileScrollBox.ReAction, AddressOf newImg_DelImg
+            AddHandler PicScrollBox.ReImgSc, AddressOf newImg_ReImg
             AddHandler HotKeySettingsManager.Instance.RegisterGlobalHotKeyEvent, AddressOf Instance_RegisterGlobalHotKeyEvent
             Notify.Icon = My.Resources.Clip
             Notify.Text = "CyvaLin"
