@@ -74,6 +74,7 @@ Public Class ScrollBox
         If obj Is Nothing = False Then
             CtrlBox.Children.Remove(obj)
             CtrlBox.UnregisterName(Id)
+            ObjArr.RemoveAll(Function(c) c.Id = Id)
         End If
     End Sub
     Public Sub Remove_All()

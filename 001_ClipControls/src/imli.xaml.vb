@@ -25,12 +25,14 @@ Public Class IMli
                     System.Windows.Media.Color.FromRgb(255, 255, 255))
 
                 manager.Visibility = Windows.Visibility.Visible
+                user.Visibility = Windows.Visibility.Hidden
 
             Else
                 textBlock.HorizontalAlignment = System.Windows.HorizontalAlignment.Right
                 PathBG.Fill = New System.Windows.Media.SolidColorBrush(
                     System.Windows.Media.Color.FromRgb(255, 255, 255))
                 user.Visibility = Windows.Visibility.Visible
+                manager.Visibility = Windows.Visibility.Hidden
 
             End If
             ' This redraws at prevSize so a change of side shows before the text next resizes.

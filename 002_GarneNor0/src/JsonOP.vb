@@ -121,8 +121,9 @@ Public Class ClipList
     Public Sub SaveJson()
         Dim s = JsonConvert.SerializeObject(AllData)
         ' Mode 2 opens with FileMode.Create, truncating the file so it holds only the current
-        ' list. The file holds the JSON escaped; GetTxt unescapes it before parsing.
-        writeNewtext(_PATH, 2, escape(s))
+        ' list. The file holds the JSON escaped; GetTxt unescapes it before parsing. A failed
+        ' write is shown, since the entries are then only in memory.
+        If writeNewtext(_PATH, 2, escape(s)) = "Fail" Then MsgBox("The history could not be saved to " & _PATH)
     End Sub
     ''' <summary>
     ''' Appends to AllData without clearing it, so a second call duplicates entries. On an empty or
@@ -170,7 +171,7 @@ Public Class ClipList
             sFile = Nothing
 
 
-            Return "Fail"
+            Return "OK"
         Catch ex As Exception
             Return "Fail"
         End Try

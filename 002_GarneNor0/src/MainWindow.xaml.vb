@@ -126,15 +126,15 @@ Public Class MainWindow
 
     ''' <summary>
     ''' Re-encodes the WPF bitmap as BMP in memory so the OCR step receives a System.Drawing bitmap.
+    ''' The stream stays open, since the bitmap reads from it for as long as it lives.
     ''' </summary>
     Private Function BitmapFromSource(bitmapsource As BitmapSource) As System.Drawing.Bitmap
         Dim bitmap As System.Drawing.Bitmap
-        Using outStream As New IO.MemoryStream()
-            Dim enc As New BmpBitmapEncoder()
-            enc.Frames.Add(BitmapFrame.Create(bitmapsource))
-            enc.Save(outStream)
-            bitmap = New System.Drawing.Bitmap(outStream)
-        End Using
+        Dim outStream As New IO.MemoryStream()
+        Dim enc As New BmpBitmapEncoder()
+        enc.Frames.Add(BitmapFrame.Create(bitmapsource))
+        enc.Save(outStream)
+        bitmap = New System.Drawing.Bitmap(outStream)
         Return bitmap
     End Function
 
@@ -268,11 +268,11 @@ Public Class MainWindow
             ElseIf Clipboard.ContainsFileDropList Then
                 If WaitClipB = False Then Exit Sub
                 Dim FilePaths As System.Collections.Specialized.StringCollection = Clipboard.GetFileDropList()
-                ' Each path in the drop list becomes its own FileLi and ClipS record. The history
-                ' is saved once, after the loop.
+                ' Each path in the drop list becomes its own FileLi and ClipS record, its id ending
+                ' in "_" and the path's index. The history is saved once, after the loop.
                 For i As Int16 = 0 To FilePaths.Count - 1
                     Dim newFile As FileLi = New FileLi
-                    newFile.Id = "F" & Format(Now, "yyyyMMddhhmmss") & Now.Millisecond
+                    newFile.Id = "F" & Format(Now, "yyyyMMddhhmmss") & Now.Millisecond & "_" & i
                     newFile.FilePath = FilePaths(i)
                     Dim iAttributes As New MoluClass.FileAttributes
                     newFile.Image = IconUtilities.ToImageSource(iAttributes.getIcon(FilePaths(i)))
@@ -316,7 +316,7 @@ Public Class MainWindow
                     ' Order is list row, then counts, then stored record. DEL also deletes the PNG
                     ' named after the id.
                     ClipS.Del(id)
-                    System.IO.File.Delete("ClipPic\" & id & ".PNG")
+                    System.IO.File.Delete(ClipPicPath & "\" & id & ".PNG")
                 Case "fDel"
                     FileScrollBox.Button_Remove_Click(id)
                     SetNavCount()
@@ -636,9 +636,12 @@ Public Class MainWindow
     End Sub
     Private Function InitHotKey(Optional HotKeyModelList As System.Collections.ObjectModel.ObservableCollection(Of HotKeyModel) = Nothing) As Boolean
         ' With no list given, the default hotkeys are registered. m_HotKeySettings, passed here,
-        ' is what WndProc matches hotkey ids against. Always returns True.
+        ' is what WndProc matches hotkey ids against. A failed registration is shown and returns
+        ' False.
         Dim errorMsg As String = HotKeyHelper.RegisterGlobalHotKey(If(HotKeyModelList, HotKeySettingsManager.Instance.LoadDefaultHotKey()), m_Hwnd, m_HotKeySettings)
         If Not String.IsNullOrEmpty(errorMsg) Then
+            MsgBox("These hotkeys could not be registered:" & vbCrLf & errorMsg)
+            Return False
         End If
         Return True
     End Function

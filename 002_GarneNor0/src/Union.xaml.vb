@@ -78,7 +78,7 @@ Partial Public Class Union
         Dim dv As New List(Of Device)
         For i As Integer = 0 To Jr.Cli.Count - 1
 
-            Dim d As New Device With {.Ico = "&#xF0D8;", .Customer = UCase(Jr.Cli(i).Cid), .product = "CyvaLin", .Installation = Jr.Cli(i).InTime, .Purchase = Jr.Cli(i).PuTime, .Usage = "", .Version = "4,2,1", .Price = IIf(Jr.Cli(i).VIp, "$19.99", "---.--"), .Brokerage = IIf(Jr.Cli(i).VIp, "$10.00", "---.--")}
+            Dim d As New Device With {.Ico = ChrW(&HF0D8), .Customer = UCase(Jr.Cli(i).Cid), .product = "CyvaLin", .Installation = Jr.Cli(i).InTime, .Purchase = Jr.Cli(i).PuTime, .Usage = "", .Version = "4,2,1", .Price = IIf(Jr.Cli(i).VIp, "$19.99", "---.--"), .Brokerage = IIf(Jr.Cli(i).VIp, "$10.00", "---.--")}
 
             dv.Add(d)
         Next

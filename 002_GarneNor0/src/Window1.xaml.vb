@@ -10,7 +10,7 @@ Partial Public Class Window1
     ''' Icons are assigned in code once the window has loaded.
     ''' </summary>
     Private Sub Window1_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
-        Button0.MIcon = "\uF240"
-        Button1.FIcon = "\ue603"
+        Button0.MIcon = ChrW(&HF240)
+        Button1.FIcon = ChrW(&HE603)
     End Sub
 End Class

@@ -39,7 +39,7 @@ Partial Public Class WindowText
     Private Shared Function getRich(ByVal richTextBox As RichTextBox) As String
         Dim textRange As TextRange
         textRange = New TextRange(richTextBox.Document.ContentStart, richTextBox.Document.ContentEnd)
-        Return DataFormats.Text
+        Return textRange.Text
     End Function
 
 End Class
