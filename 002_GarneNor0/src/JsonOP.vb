@@ -99,12 +99,10 @@ Public Class ClipList
         SaveJson()
     End Sub
     Public Sub DelList(T As String)
-        Dim num = 0
         ' Walks backward so RemoveAt does not shift entries not yet checked.
         For ii = AllData.Count - 1 To 0 Step -1
             If AllData.Item(ii).Type = T Then
                 AllData.RemoveAt(ii)
-                num += 1
             End If
         Next
         SaveJson()

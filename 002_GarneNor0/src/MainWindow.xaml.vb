@@ -210,7 +210,7 @@ Public Class MainWindow
                 ' Forward the change so viewers later in the chain are still notified.
                 SendMessage(hWndNextViewer, msg, wideParam, longParam)
                 Exit Select
-            Case 786 ' WM_HOTKEY
+            Case WM_HOTKEY
                 Dim id As Integer = wideParam.ToInt32()
                 If id = m_HotKeySettings(EHotKeySetting.FULL_SCREEN_CAPTURE) Then
                     IsOcr = False

@@ -34,10 +34,7 @@ Public Class myWebBox
         Set(value As String)
             _url = value
 
-            Dim a As String
-            a = value
-
-            Dim result As New Uri(a)
+            Dim result As New Uri(value)
         End Set
     End Property
     Private _hide As Boolean = False
