@@ -13,7 +13,7 @@ Public Class ImgLi
 
     End Sub
 
-    Public Event DelImg(ByVal act As String, ByVal id As String, ByVal con As String)
+    Public Event ReAction(ByVal act As String, ByVal id As String, ByVal con As String)
     Public Event ReImg(ByVal img As System.Windows.Media.ImageSource)
 
     Private _Ischeck As Boolean
@@ -95,11 +95,11 @@ Public Class ImgLi
     End Sub
 
     ''' <summary>
-    ''' Every action leaves through DelImg, and listeners tell them apart by act: "aCheck" on a
+    ''' Every action leaves through ReAction, and listeners tell them apart by act: "aCheck" on a
     ''' click, "Show" from View, "DEL" from Delete. The con argument is always empty here.
     ''' </summary>
     Private Sub RadioButton_Click(sender As Object, e As Windows.RoutedEventArgs)
-        RaiseEvent DelImg("aCheck", Id, "")
+        RaiseEvent ReAction("aCheck", Id, "")
     End Sub
 
     Private Sub mainImg_SourceUpdated(sender As Object, e As Windows.Data.DataTransferEventArgs)
@@ -128,10 +128,10 @@ Public Class ImgLi
     End Sub
 
     Private Sub SeeAct_Click(sender As Object, e As Windows.RoutedEventArgs)
-        RaiseEvent DelImg("Show", _Id, "")
+        RaiseEvent ReAction("Show", _Id, "")
     End Sub
 
     Private Sub DelAct_Click(sender As Object, e As Windows.RoutedEventArgs)
-        RaiseEvent DelImg("DEL", _Id, "")
+        RaiseEvent ReAction("DEL", _Id, "")
     End Sub
 End Class

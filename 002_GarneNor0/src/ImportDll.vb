@@ -57,6 +57,6 @@ Module ImportDll
     Public SoftName As String = "CyvaLin"
     Public Isvip As Boolean = False
     Public IsUnion As Boolean = False
-    Public CashNum As Boolean = False
+    Public CashSent As Boolean = False
 #End Region
 End Module

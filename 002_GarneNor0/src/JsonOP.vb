@@ -130,10 +130,10 @@ Public Class ClipList
     ''' </summary>
     Public Sub ReadJson()
         Try
-            Dim i = JsonConvert.DeserializeObject(Of List(Of ClipData))(GetTxt())
-            For ii = 0 To i.Count - 1
-                AllData.Add(i.Item(ii))
-                RaiseEvent reData(i.Item(ii))
+            Dim entries = JsonConvert.DeserializeObject(Of List(Of ClipData))(GetTxt())
+            For ii = 0 To entries.Count - 1
+                AllData.Add(entries.Item(ii))
+                RaiseEvent reData(entries.Item(ii))
                 ' Blocks 100 ms per entry: 50 entries take at least 5 seconds.
                 Thread.Sleep(100)
             Next

@@ -99,7 +99,7 @@ Public Class MainWindow
             Try
                 Dim newImg As New ClipControls.OcrLi
                 newImg.Text = ""
-                AddHandler newImg.ReAction, AddressOf newImg_DelImg
+                AddHandler newImg.ReAction, AddressOf List_ReAction
                 ' The text starts empty. Show_Ocr fills it and adds the ClipS record once the OCR
                 ' thread reports, so the history record exists only after a result comes back.
                 newImg.Id = "O" + Format(Now, "yyyyMMddhhmmss") & Now.Millisecond
@@ -112,7 +112,7 @@ Public Class MainWindow
         Else
             Dim newImg As New ClipControls.ImgLi
             newImg.MainSource = bc
-            AddHandler newImg.DelImg, AddressOf newImg_DelImg
+            AddHandler newImg.ReAction, AddressOf List_ReAction
             AddHandler newImg.ReImg, AddressOf newImg_ReImg
             newImg.Id = "A" + Format(Now, "yyyyMMddhhmmss") & Now.Millisecond
             ClipS.Add(New ClipData(newImg.Id, "IMG", newImg.Id & ".PNG"))
@@ -257,7 +257,7 @@ Public Class MainWindow
                 Dim newTxt As TxtLi = New TxtLi
                 newTxt.Margin = New Thickness(0, 0, 0, 0)
                 newTxt.Text = Clipboard.GetText
-                AddHandler newTxt.ReAction, AddressOf newImg_DelImg
+                AddHandler newTxt.ReAction, AddressOf List_ReAction
                 ' An id is a type letter, the time as yyyyMMddhhmmss (hh is the 12-hour clock) and
                 ' the millisecond without padding. NewWindow_ReSave reads the letter.
                 newTxt.Id = "T" & Format(Now, "yyyyMMddhhmmss") & Now.Millisecond
@@ -276,7 +276,7 @@ Public Class MainWindow
                     newFile.FilePath = FilePaths(i)
                     Dim iAttributes As New MoluClass.FileAttributes
                     newFile.Image = IconUtilities.ToImageSource(iAttributes.getIcon(FilePaths(i)))
-                    AddHandler newFile.ReAction, AddressOf newImg_DelImg
+                    AddHandler newFile.ReAction, AddressOf List_ReAction
                     ClipS.Add(New ClipData(newFile.Id, "File", newFile.FilePath))
                     FileScrollBox.Button_Add_Click(newFile, newFile.Id)
                 Next
@@ -291,7 +291,7 @@ Public Class MainWindow
                 SaveToImage(bi, newImg.Id & ".PNG")
 
                 newImg.MainSource = bi
-                AddHandler newImg.DelImg, AddressOf newImg_DelImg
+                AddHandler newImg.ReAction, AddressOf List_ReAction
                 AddHandler newImg.ReImg, AddressOf newImg_ReImg
                 ClipS.Add(New ClipData(newImg.Id, "IMG", newImg.Id & ".PNG"))
                 PicScrollBox.Button_Add_Click(newImg, newImg.Id)
@@ -307,7 +307,7 @@ Public Class MainWindow
     ''' One handler serves every list action. a is the action code, and con carries the item's text
     ''' or path where the action needs it.
     ''' </summary>
-    Private Sub newImg_DelImg(ByVal a As String, ByVal id As String, con As String)
+    Private Sub List_ReAction(ByVal a As String, ByVal id As String, con As String)
         Try
             Select Case a
                 Case "DEL"
@@ -526,7 +526,7 @@ Public Class MainWindow
                     newSource.EndInit()
                     imgSource = newSource
                     newImg.MainSource = imgSource
-                    AddHandler newImg.DelImg, AddressOf newImg_DelImg
+                    AddHandler newImg.ReAction, AddressOf List_ReAction
                     AddHandler newImg.ReImg, AddressOf newImg_ReImg
                     newImg.Id = d.id
                     PicScrollBox.Button_Add_Click(newImg, newImg.Id)
@@ -535,18 +535,18 @@ Public Class MainWindow
                     newFile.Id = d.id
                     newFile.FilePath = d.Content
                     newFile.Image = MoluClass.IconUtilities.ToImageSource(New MoluClass.FileAttributes().getIcon(d.Content))
-                    AddHandler newFile.ReAction, AddressOf newImg_DelImg
+                    AddHandler newFile.ReAction, AddressOf List_ReAction
                     FileScrollBox.Button_Add_Click(newFile, newFile.Id)
                 Case "TXT"
                     Dim newTxt As TxtLi = New TxtLi
                     newTxt.Text = d.Content
-                    AddHandler newTxt.ReAction, AddressOf newImg_DelImg
+                    AddHandler newTxt.ReAction, AddressOf List_ReAction
                     newTxt.Id = d.id
                     TxtScrollBox.Button_Add_Click(newTxt, newTxt.Id)
                 Case "OCR"
                     Dim newTxt As OcrLi = New OcrLi
                     newTxt.Text = d.Content
-                    AddHandler newTxt.ReAction, AddressOf newImg_DelImg
+                    AddHandler newTxt.ReAction, AddressOf List_ReAction
                     newTxt.Id = d.id
                     OcrScrollBox.Button_Add_Click(newTxt, newTxt.Id)
             End Select
@@ -556,7 +556,7 @@ Public Class MainWindow
 
         End Try
     End Sub
-    Private Sub WinHead_ReWinAct(ByVal s As String)
+    Private Sub NowBottom_ReBottomAct(ByVal s As String)
 
         Select Case s
             Case "Clear"
@@ -697,15 +697,15 @@ Public Class MainWindow
         End Select
 
     End Sub
-    Private Sub WinHead_MouseDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Me.MouseDown
+    Private Sub MainWindow_MouseDown(sender As Object, e As System.Windows.Input.MouseButtonEventArgs) Handles Me.MouseDown
         If e.LeftButton Then
             Fsta.Press = True
             Fsta.Px = e.GetPosition(Me).X
             Fsta.Py = e.GetPosition(Me).Y
         End If
     End Sub
-    Private Sub WinHead_MouseUp(ByVal sender As Object,
-                                ByVal e As WindowsHookLib.MouseEventArgs) Handles mHook.MouseUp
+    Private Sub mHook_MouseUp(ByVal sender As Object,
+                              ByVal e As WindowsHookLib.MouseEventArgs) Handles mHook.MouseUp
         Fsta.Press = False
     End Sub
     Private Sub MainWindow_Activated(sender As Object, e As EventArgs) Handles Me.Activated
@@ -736,10 +736,10 @@ Public Class MainWindow
             AddHandler ClipS.Read_json, AddressOf ClipS_Read_json
 
             AddHandler Notify.MouseDoubleClick, AddressOf NotifyIcon1_MouseDoubleClick
-            AddHandler TxtScrollBox.ReAction, AddressOf newImg_DelImg
-            AddHandler PicScrollBox.ReAction, AddressOf newImg_DelImg
-            AddHandler OcrScrollBox.ReAction, AddressOf newImg_DelImg
-            AddHandler FileScrollBox.ReAction, AddressOf newImg_DelImg
+            AddHandler TxtScrollBox.ReAction, AddressOf List_ReAction
+            AddHandler PicScrollBox.ReAction, AddressOf List_ReAction
+            AddHandler OcrScrollBox.ReAction, AddressOf List_ReAction
+            AddHandler FileScrollBox.ReAction, AddressOf List_ReAction
             AddHandler PicScrollBox.ReImgSc, AddressOf newImg_ReImg
             AddHandler HotKeySettingsManager.Instance.RegisterGlobalHotKeyEvent, AddressOf Instance_RegisterGlobalHotKeyEvent
             Notify.Icon = My.Resources.Clip

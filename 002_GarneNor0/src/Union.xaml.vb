@@ -118,9 +118,9 @@ Partial Public Class Union
 
 
     Private Sub FButton_Click(sender As Object, e As RoutedEventArgs)
-        Dim UnionFord As New ZipHelper(ImportDll.UnionZip)
-        AddHandler UnionFord.reAct, AddressOf zip_reAct
-        Dim p As New ThreadStart(AddressOf UnionFord.ZipRun)
+        Dim UnionZipper As New ZipHelper(ImportDll.UnionZip)
+        AddHandler UnionZipper.reAct, AddressOf zip_reAct
+        Dim p As New ThreadStart(AddressOf UnionZipper.ZipRun)
         Dim t As New Thread(p)
         t.Start()
 
@@ -145,8 +145,8 @@ Partial Public Class Union
 
     Private Sub withdraw_Click(sender As Object, e As RoutedEventArgs)
         MsgBox("Your request has been sent to us and we will proceed as soon as possible.")
-        If CashNum = False Then
-            CashNum = True
+        If CashSent = False Then
+            CashSent = True
             Dim pList As New List(Of KeyValuePair(Of String, String))
             pList.Add(New KeyValuePair(Of String, String)("uid", Sid))
             Dim cPost As New MoluClass.Chat("http://partners.example/cashHandler.ashx", pList)
