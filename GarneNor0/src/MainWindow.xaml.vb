@@ -161,7 +161,7 @@ Public Class MainWindow
             ' saved.
             Me.Dispatcher.Invoke(newDele, New Object() {id, str})
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -173,7 +173,7 @@ Public Class MainWindow
             ClipS.SaveJson()
             OcrScrollBox.SetOcrText(id, str)
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
     End Sub
 #End Region
@@ -300,7 +300,7 @@ Public Class MainWindow
             ElseIf Clipboard.ContainsData(DataFormats.Rtf) Then
             End If
         Catch ex As Exception
-            Trace.Write(ex.Message.ToString)
+            Trace.Write(ex.Message)
         End Try
     End Sub
     ''' <summary>
@@ -391,7 +391,7 @@ Public Class MainWindow
                     Threading.ThreadPool.QueueUserWorkItem(Sub() tths.Sleep())
             End Select
         Catch ex As Exception
-            MsgBox(ex.Message.ToString & vbCrLf & "Possible reasons:System conflicts caused by other clipboard software." & vbCrLf & "Workaround:Try to close the other clipboard software, if still can not run properly, please send an email to admin@vendor.example, I will help you solve this bug")
+            MsgBox(ex.Message & vbCrLf & "Possible reasons:System conflicts caused by other clipboard software." & vbCrLf & "Workaround:Try to close the other clipboard software, if still can not run properly, please send an email to admin@vendor.example, I will help you solve this bug")
         End Try
 
     End Sub
@@ -932,7 +932,7 @@ Public Class MainWindow
                 Try
                     End
                 Catch ex As Exception
-                    MsgBox(ex.Message.ToString)
+                    MsgBox(ex.Message)
                 End Try
         End Select
     End Sub
