@@ -86,7 +86,7 @@ Public Class FileLi
         End Try
     End Sub
 
-    Private Sub Edit_Act_Click(sender As Object, e As RoutedEventArgs)
+    Private Sub See_Act_Click(sender As Object, e As RoutedEventArgs)
         RaiseEvent ReAction("FileS", _Id, FilePath)
     End Sub
 
