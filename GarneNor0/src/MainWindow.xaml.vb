@@ -129,13 +129,11 @@ Public Class MainWindow
     ''' The stream stays open, since the bitmap reads from it for as long as it lives.
     ''' </summary>
     Private Function BitmapFromSource(bitmapsource As BitmapSource) As System.Drawing.Bitmap
-        Dim bitmap As System.Drawing.Bitmap
         Dim outStream As New IO.MemoryStream()
         Dim enc As New BmpBitmapEncoder()
         enc.Frames.Add(BitmapFrame.Create(bitmapsource))
         enc.Save(outStream)
-        bitmap = New System.Drawing.Bitmap(outStream)
-        Return bitmap
+        Return New System.Drawing.Bitmap(outStream)
     End Function
 
 #Region "OCR"
@@ -516,7 +514,6 @@ Public Class MainWindow
             Select Case d.Type
                 Case "IMG"
                     Dim newImg As New ImgLi
-                    Dim imgSource As BitmapSource
                     Dim newSource As New BitmapImage
                     newSource.BeginInit()
                     newSource.UriSource = New Uri(ClipPicPath & "\" & d.Content)
@@ -524,8 +521,7 @@ Public Class MainWindow
                     ' on the PNG staying on disk.
                     newSource.CacheOption = BitmapCacheOption.OnLoad
                     newSource.EndInit()
-                    imgSource = newSource
-                    newImg.MainSource = imgSource
+                    newImg.MainSource = newSource
                     AddHandler newImg.ReAction, AddressOf List_ReAction
                     AddHandler newImg.ReImg, AddressOf newImg_ReImg
                     newImg.Id = d.id
